@@ -1,0 +1,6 @@
+<%@ Page %>
+<!DOCTYPE html>
+<html>
+<head><title>Access denied</title></head>
+<body><p>Your account does not hold the security administrator role needed for this screen.</p></body>
+</html>

@@ -78,7 +78,7 @@ Namespace Telerik.Web.UI
     End Class
 
     Public Class RadGrid
-        Inherits WebControls.WebControl
+        Inherits Control
 
         Public Event NeedDataSource As EventHandler(Of GridNeedDataSourceEventArgs)
         Public Event ColumnCreated As EventHandler(Of GridColumnCreatedEventArgs)

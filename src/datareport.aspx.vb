@@ -2,19 +2,18 @@ Partial Class admin_passwordresetportal_reporting_datareport
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Titles and the role check run only on the first request. Postbacks rely on having passed
-        ' the check then.
+        ' The role check runs on every request, postbacks included; titles are set only on the first.
+        Passwordstate.Common.QuerySessionStatus(Page.Request.Url.AbsolutePath)
+
+        litHead.Text = System.Environment.NewLine & Passwordstate.Common.ReturnCSSStyling()
+
+        If Passwordstate.SecurityAdmin.QueryIfSecurityAdminRole("PR Reporting") = False Then
+            ' Passing True ends the response, so no report text or data is set for users without the
+            ' reporting role.
+            Response.Redirect("/error/nonsecurityadmin.aspx", True)
+        End If
+
         If Page.IsPostBack = False Then
-            Passwordstate.Common.QuerySessionStatus(Page.Request.Url.AbsolutePath)
-
-            litHead.Text = System.Environment.NewLine & Passwordstate.Common.ReturnCSSStyling()
-
-            If Passwordstate.SecurityAdmin.QueryIfSecurityAdminRole("PR Reporting") = False Then
-                ' Passing True ends the response, so no report text is set for users without the
-                ' reporting role.
-                Response.Redirect("/error/nonsecurityadmin.aspx", True)
-            End If
-
             ' ReportType is compared case-sensitively. An unmatched value leaves the name and
             ' description labels unchanged.
             If Request.QueryString("ReportType") = "PolicyConflict" Then

@@ -44,6 +44,9 @@ Public Class ReportPageTests
         Dim response = Site.Follow(browser, browser.GetAsync(Site.Url & "datareport.aspx?ReportType=NoPolicy").Result)
         Assert.Equal("/error/nonsecurityadmin.aspx", response.RequestMessage.RequestUri.AbsolutePath)
         Assert.Contains("security administrator role", response.Content.ReadAsStringAsync().Result)
+
+        Dim filtered = Site.Client(account).PostAsync(Site.Url & "datareport.aspx?ReportType=NoPolicy", New FormUrlEncodedContent(New Dictionary(Of String, String) From {{"__EVENTTARGET", "RadGrid1"}})).Result
+        Assert.Equal("/error/nonsecurityadmin.aspx", filtered.Headers.Location?.OriginalString)
     End Sub
 
     <Fact>
